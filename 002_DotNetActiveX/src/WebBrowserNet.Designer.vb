@@ -70,7 +70,6 @@ Partial Class WebBrowserNet
         '
         'TabPage1
         '
-        Me.TabPage1.ImageKey = "(aucun)"
         Me.TabPage1.Location = New System.Drawing.Point(4, 23)
         Me.TabPage1.Name = "TabPage1"
         Me.TabPage1.Padding = New System.Windows.Forms.Padding(3)
