@@ -1,13 +1,20 @@
 Public Class WebBrowserNetTests
-    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
-        Return parent.Controls.Find(name, True)(0)
-    End Function
-
     <Fact>
     Public Sub NewControlHasOneTabAndItsButtonImages()
-        Using control As New WebBrowserNet
-            Assert.Equal(1, control.TabCount)
-            Assert.IsType(Of System.Drawing.Bitmap)(Find(Of Button)(control, "bt_Param").BackgroundImage)
+        Using host As New Host
+            Assert.Equal(1, host.Control.TabCount)
+            Assert.IsType(Of System.Drawing.Bitmap)(host.Find(Of Button)("bt_Param").BackgroundImage)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UrlOpensThePageAndShowsItsTitleAsCaption()
+        Using host As New Host
+            Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "A page whose title is long"))
+
+            Dim tabs As TabControl = host.Find(Of TabControl)("tabControl_webBrowsers")
+            Assert.Equal("A page whose title is...", tabs.SelectedTab.Text)
+            Assert.Equal("http://" & Host.Root & "A page whose title is long", host.Find(Of TextBox)("tb_Url").Text)
         End Using
     End Sub
 End Class

@@ -1,0 +1,84 @@
+Imports System.Net
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Does the ActiveX host's part, as the example does: the control docked in a shown form, its
+''' events written down. Pages are served on 127.0.0.1, each titled with its own path.
+''' </summary>
+Friend Class Host
+    Implements IDisposable
+
+    Public Shared ReadOnly Root As String = Serve()
+    Public ReadOnly Form As New Form With {.Width = 1024, .Height = 800}
+    Public WithEvents Control As WebBrowserNet = CreateObject("DotNetActiveX.WebBrowserNet")
+    Public ReadOnly Events As New List(Of String)
+
+    Public Sub New()
+        Control.Dock = DockStyle.Fill
+        Form.Controls.Add(Control)
+        Form.Show()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Serve() As String
+        Dim port As Integer
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        port = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Dim listener As New HttpListener
+        listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
+        listener.Start()
+        Dim server As New Thread(
+            Sub()
+                Do
+                    Dim context As HttpListenerContext = listener.GetContext()
+                    Dim title As String = Uri.UnescapeDataString(context.Request.Url.AbsolutePath.Substring(1))
+                    Dim page As Byte() = Text.Encoding.UTF8.GetBytes(String.Format("<html><head><title>{0}</title></head><body>{0}</body></html>", title))
+                    context.Response.OutputStream.Write(page, 0, page.Length)
+                    context.Response.Close()
+                Loop
+            End Sub) With {.IsBackground = True}
+        server.Start()
+        Return String.Format("127.0.0.1:{0}/", port)
+    End Function
+
+    ''' <summary>Pumps messages until the condition holds or ten seconds pass.</summary>
+    Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim limit As Date = Date.Now.AddSeconds(10)
+        Do Until condition() OrElse Date.Now > limit
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Return condition()
+    End Function
+
+    ''' <summary>Runs the action, then pumps until PageLoaded has been raised once more.</summary>
+    Public Function Load(action As Action) As Boolean
+        Dim count As Integer = Events.Where(Function(e) e = "PageLoaded").Count
+        action()
+        Return WaitFor(Function() Events.Where(Function(e) e = "PageLoaded").Count > count)
+    End Function
+
+    Public Function Find(Of T As Control)(name As String) As T
+        Return Control.Controls.Find(name, True)(0)
+    End Function
+
+    Private Sub Control_PageLoaded() Handles Control.PageLoaded
+        Events.Add("PageLoaded")
+    End Sub
+
+    Private Sub Control_InvalidSiteConfiance(msg As String) Handles Control.InvalidSiteConfiance
+        Events.Add("Invalid: " & msg)
+    End Sub
+
+    Private Sub Control_FocusOnCtrl(sender As String) Handles Control.FocusOnCtrl
+        Events.Add("Focus: " & sender)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.Dispose()
+    End Sub
+End Class
