@@ -45,9 +45,9 @@ Friend Class Host
         Return String.Format("127.0.0.1:{0}/", port)
     End Function
 
-    ''' <summary>Pumps messages until the condition holds or ten seconds pass.</summary>
-    Public Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        Dim limit As Date = Date.Now.AddSeconds(10)
+    ''' <summary>Pumps messages until the condition holds or the seconds pass.</summary>
+    Public Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 10) As Boolean
+        Dim limit As Date = Date.Now.AddSeconds(seconds)
         Do Until condition() OrElse Date.Now > limit
             Application.DoEvents()
             Thread.Sleep(10)
@@ -56,10 +56,35 @@ Friend Class Host
     End Function
 
     ''' <summary>Runs the action, then pumps until PageLoaded has been raised once more.</summary>
-    Public Function Load(action As Action) As Boolean
+    Public Function Load(action As Action, Optional seconds As Integer = 10) As Boolean
         Dim count As Integer = Events.Where(Function(e) e = "PageLoaded").Count
         action()
-        Return WaitFor(Function() Events.Where(Function(e) e = "PageLoaded").Count > count)
+        Return WaitFor(Function() Events.Where(Function(e) e = "PageLoaded").Count > count, seconds)
+    End Function
+
+    Public ReadOnly Property Tabs As TabControl
+        Get
+            Return Find(Of TabControl)("tabControl_webBrowsers")
+        End Get
+    End Property
+
+    ''' <summary>Clicks one of the control's own buttons.</summary>
+    Public Sub Click(name As String)
+        Find(Of Button)(name).PerformClick()
+    End Sub
+
+    ''' <summary>Types an address in the URL box and presses Enter.</summary>
+    Public Sub Type(address As String)
+        Dim box As TextBox = Find(Of TextBox)("tb_Url")
+        box.Text = address
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+    End Sub
+
+    ''' <summary>A trust-list file holding the given host names.</summary>
+    Public Shared Function TrustFile(ParamArray hosts As String()) As String
+        Dim name As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(name, hosts)
+        Return name
     End Function
 
     Public Function Find(Of T As Control)(name As String) As T
