@@ -804,8 +804,9 @@ Public Class WebBrowserNet
         k.DeleteSubKey("Control", False)
         ' Open the 'InProcServer32' sub key. 
         Dim inprocServer32 As RegistryKey = k.OpenSubKey("InprocServer32", True)
-        ' Delete the CodeBase key. 
-        k.DeleteSubKey("CodeBase", False)
+        ' Delete the CodeBase value. 
+        inprocServer32.DeleteValue("CodeBase", False)
+        inprocServer32.Close()
         ' Close the key. 
         k.Close()
         MessageBox.Show("UnRegistered")
@@ -1422,7 +1423,7 @@ Public Class WebBrowserNet
 
     Public Sub TestShowErrorScript(index As Integer)
         Dim TheBrowser As ExtendedWebBrowser = Nothing
-        If index < tabControl_webBrowsers.TabCount Then
+        If index <= tabControl_webBrowsers.TabCount Then
 
             If GetBrowserInTab(tabControl_webBrowsers.TabPages(index - 1), TheBrowser) Then
 
