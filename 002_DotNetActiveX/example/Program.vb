@@ -6,7 +6,7 @@ Imports Microsoft.Win32
 ''' with the trust-list file given after it. With /register or /unregister it does the
 ''' registration tool's part instead.
 ''' </summary>
-Module Program
+Public Module Program
     Private WithEvents Browser As DotNetActiveX.WebBrowserNet
 
     <STAThread>
@@ -26,7 +26,7 @@ Module Program
     End Sub
 
     ''' <summary>Creates the class's key and lets the class register itself, or the reverse.</summary>
-    Private Sub Register(register As Boolean)
+    Public Sub Register(register As Boolean)
         Dim key As String = "CLSID\" & GetType(DotNetActiveX.WebBrowserNet).GUID.ToString("B")
         If register Then
             Registry.ClassesRoot.CreateSubKey(key & "\InprocServer32").Close()

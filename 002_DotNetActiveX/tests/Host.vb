@@ -1,8 +1,6 @@
 Imports System.Net
 Imports System.Threading
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Does the ActiveX host's part, as the example does: the control docked in a shown form, its
 ''' events written down. Pages are served on 127.0.0.1, each titled with its own path.
@@ -79,6 +77,31 @@ Friend Class Host
         box.Text = address
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New KeyEventArgs(Keys.Enter)})
     End Sub
+
+    ''' <summary>
+    ''' Runs a call that shows a modal box; once the box is up, hands it to answer, closes it and
+    ''' returns the message it showed (Mono keeps a message box's text in msgbox_text), or Nothing
+    ''' when no box came up.
+    ''' </summary>
+    Public Shared Function Modal(showing As Action, Optional answer As Action(Of Form) = Nothing) As String
+        Dim message As String = Nothing
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler timer.Tick,
+            Sub()
+                Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                If box Is Nothing Then Return
+                timer.Stop()
+                If answer IsNot Nothing Then answer(box)
+                Dim text As Reflection.FieldInfo = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                message = If(text Is Nothing, box.Text, text.GetValue(box))
+                box.Close()
+            End Sub
+        timer.Start()
+        showing()
+        WaitFor(Function() message IsNot Nothing, 1)
+        timer.Dispose()
+        Return message
+    End Function
 
     ''' <summary>A trust-list file holding the given host names.</summary>
     Public Shared Function TrustFile(ParamArray hosts As String()) As String
