@@ -140,7 +140,6 @@ Namespace Mono.WebKit
         End Function
 
         Public Overrides Function Invoke(msg As IMessage) As IMessage
-            ' The class's own constructor has nothing to do.
             ' The class's own constructor has nothing to do. Mono's construction call does not name
             ' its method, so the reply is built from a call that does.
             If TypeOf msg Is IConstructionCallMessage Then
