@@ -11,9 +11,7 @@ Public Class WebBrowserNetTests
     Public Sub UrlOpensThePageAndShowsItsTitleAsCaption()
         Using host As New Host
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "A page whose title is long"))
-
-            Dim tabs As TabControl = host.Find(Of TabControl)("tabControl_webBrowsers")
-            Assert.Equal("A page whose title is...", tabs.SelectedTab.Text)
+            Assert.Equal("A page whose title is...", host.Tabs.SelectedTab.Text)
             Assert.Equal("http://" & Host.Root & "A page whose title is long", host.Find(Of TextBox)("tb_Url").Text)
         End Using
     End Sub
