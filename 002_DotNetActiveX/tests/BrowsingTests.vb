@@ -3,10 +3,6 @@
 ''' and the trust list.
 ''' </summary>
 Public Class BrowsingTests
-    Private Shared Function Page(title As String) As String
-        Return String.Format("<html><head><title>{0}</title></head><body>{0}</body></html>", title)
-    End Function
-
     <Fact>
     Public Sub UrlBoxEnterAndRefreshLoadTheAddressAgain()
         Using host As New Host
@@ -35,8 +31,8 @@ Public Class BrowsingTests
     <Fact>
     Public Sub DocumentTextOpensTheHtmlTabAndKeepsItsHistory()
         Using host As New Host
-            Assert.True(host.Load(Sub() host.Control.DocumentText = Page("Html one")))
-            Assert.True(host.Load(Sub() host.Control.DocumentText = Page("Html two")))
+            Assert.True(host.Load(Sub() host.Control.DocumentText = Host.Page("Html one")))
+            Assert.True(host.Load(Sub() host.Control.DocumentText = Host.Page("Html two")))
 
             Assert.Equal(1, host.Control.TabCount)
             Assert.Equal("Html two", host.Tabs.SelectedTab.Text)
@@ -52,12 +48,12 @@ Public Class BrowsingTests
     <Fact>
     Public Sub AddressAfterHtmlOpensANewTabAndDocumentTextReadsIt()
         Using host As New Host
-            Assert.True(host.Load(Sub() host.Control.DocumentText = Page("Html")))
+            Assert.True(host.Load(Sub() host.Control.DocumentText = Host.Page("Html")))
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Address"))
 
             Assert.Equal(2, host.Control.TabCount)
-            Assert.Equal({"Html", "Address"}, host.Tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
-            Assert.Equal(Page("Address"), host.Control.DocumentText)
+            Assert.Equal({"Html", "Address"}, host.Captions())
+            Assert.Equal(Host.Page("Address"), host.Control.DocumentText)
         End Using
     End Sub
 
@@ -77,14 +73,14 @@ Public Class BrowsingTests
     <Fact>
     Public Sub SetDocumentHtmlTargetsNewCurrentOrNumberedTab()
         Using host As New Host
-            Assert.Equal(2, host.Control.SetDocumentHtml(Page("New"), -1))
-            Assert.Equal(3, host.Control.SetDocumentHtml(Page("Beyond"), 9))
-            Assert.Equal(1, host.Control.SetDocumentHtml(Page("First"), 1))
+            Assert.Equal(2, host.Control.SetDocumentHtml(Host.Page("New"), -1))
+            Assert.Equal(3, host.Control.SetDocumentHtml(Host.Page("Beyond"), 9))
+            Assert.Equal(1, host.Control.SetDocumentHtml(Host.Page("First"), 1))
             Assert.True(Host.WaitFor(Function() host.Tabs.TabPages(0).Text = "First"))
 
-            Assert.Equal(1, host.Control.SetDocumentHtml(Page("Current"), 0))
+            Assert.Equal(1, host.Control.SetDocumentHtml(Host.Page("Current"), 0))
             Assert.True(Host.WaitFor(Function() host.Tabs.TabPages(0).Text = "Current"))
-            Assert.Equal({"Current", "New", "Beyond"}, host.Tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
+            Assert.Equal({"Current", "New", "Beyond"}, host.Captions())
             Assert.False(host.Control.MultiTab)
         End Using
     End Sub
@@ -97,7 +93,7 @@ Public Class BrowsingTests
             Assert.True(host.Load(Sub() Assert.Equal(3, host.Control.SetUrl(Host.Root & "Beyond", 7))))
             Assert.True(host.Load(Sub() Assert.Equal(3, host.Control.SetUrl(Host.Root & "Numbered", 1))))
 
-            Assert.Equal({"Numbered", "New", "Beyond"}, host.Tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
+            Assert.Equal({"Numbered", "New", "Beyond"}, host.Captions())
             Assert.False(host.Control.MultiTab)
         End Using
     End Sub

@@ -5,10 +5,6 @@ Imports Microsoft.Win32
 ''' script errors, printing, size, parent window, focus and COM registration.
 ''' </summary>
 Public Class ControlTests
-    Private Shared Function Captions(host As Host) As String()
-        Return host.Tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray()
-    End Function
-
     <Fact>
     Public Sub AddAndDeleteButtonsKeepBetweenOneTabAndMaxTab()
         Using host As New Host
@@ -35,13 +31,13 @@ Public Class ControlTests
 
             host.Control.Tab = "2"
             host.Click("bt_DeleteTab")
-            Assert.Equal({"First", "Html"}, Captions(host))
+            Assert.Equal({"First", "Html"}, host.Captions())
             host.Control.Tab = "1"
             host.Control.Tab = "2"
             Assert.False(host.Find(Of TextBox)("tb_Url").Enabled)
 
             Assert.True(host.Load(Sub() host.Control.DocumentText = "<title>Again</title>"))
-            Assert.Equal({"First", "Again"}, Captions(host))
+            Assert.Equal({"First", "Again"}, host.Captions())
         End Using
     End Sub
 
@@ -62,11 +58,11 @@ Public Class ControlTests
             Assert.False(host.Control.TabCaption(2, ""))
             Assert.False(host.Control.TabCaption(4, "Four"))
             host.Control.TabTitles = "A||C"
-            Assert.Equal({"A", "Two", "C"}, Captions(host))
+            Assert.Equal({"A", "Two", "C"}, host.Captions())
             Assert.Equal("A||C", host.Control.TabTitles)
 
             host.Control.TabCount = 1
-            Assert.Equal({"A"}, Captions(host))
+            Assert.Equal({"A"}, host.Captions())
         End Using
     End Sub
 
@@ -102,16 +98,16 @@ Public Class ControlTests
             host.Control.MaxTab = 2
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "One"))
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Two"))
-            Assert.Equal({"Two"}, Captions(host))
+            Assert.Equal({"Two"}, host.Captions())
 
             host.Click("bt_chxNewTab")
             Assert.True(host.Control.MultiTab And host.Control.JavaNewTab)
             Assert.NotEqual(colour, button.BackColor)
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Three"))
-            Assert.Equal({"Two", "Three"}, Captions(host))
+            Assert.Equal({"Two", "Three"}, host.Captions())
 
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Four"))
-            Assert.Equal({"Two", "Four"}, Captions(host))
+            Assert.Equal({"Two", "Four"}, host.Captions())
             Assert.False(host.Control.MultiTab)
             Assert.Equal(colour, button.BackColor)
         End Using

@@ -34,13 +34,18 @@ Friend Class Host
                 Do
                     Dim context As HttpListenerContext = listener.GetContext()
                     Dim title As String = Uri.UnescapeDataString(context.Request.Url.AbsolutePath.Substring(1))
-                    Dim page As Byte() = Text.Encoding.UTF8.GetBytes(String.Format("<html><head><title>{0}</title></head><body>{0}</body></html>", title))
-                    context.Response.OutputStream.Write(page, 0, page.Length)
+                    Dim body As Byte() = Text.Encoding.UTF8.GetBytes(Page(title))
+                    context.Response.OutputStream.Write(body, 0, body.Length)
                     context.Response.Close()
                 Loop
             End Sub) With {.IsBackground = True}
         server.Start()
         Return String.Format("127.0.0.1:{0}/", port)
+    End Function
+
+    ''' <summary>A page whose title and body are the given text.</summary>
+    Public Shared Function Page(title As String) As String
+        Return String.Format("<html><head><title>{0}</title></head><body>{0}</body></html>", title)
     End Function
 
     ''' <summary>Pumps messages until the condition holds or the seconds pass.</summary>
@@ -65,6 +70,11 @@ Friend Class Host
             Return Find(Of TabControl)("tabControl_webBrowsers")
         End Get
     End Property
+
+    ''' <summary>The captions of the tabs, in order.</summary>
+    Public Function Captions() As String()
+        Return Tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray()
+    End Function
 
     ''' <summary>Clicks one of the control's own buttons.</summary>
     Public Sub Click(name As String)
