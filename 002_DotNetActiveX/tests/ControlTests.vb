@@ -76,6 +76,8 @@ Public Class ControlTests
             Assert.False(host.Control.TabCaption(1, "One"))
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Single"))
             Assert.Equal("Single", host.Control.Text)
+            Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Second"))
+            Assert.Equal("Second", host.Control.Text)
             Assert.Equal("New Tab", host.Tabs.TabPages(0).Text)
 
             host.Control.ShowStyle = 1

@@ -28,7 +28,7 @@ Namespace Mono.WebKit
         Implements IRemotingTypeInfo
 
         Private Html As String = ""
-        Private Address As String = "about:blank"
+        Private Address As String
         Private ReadOnly History As New List(Of String)
         Private Position As Integer = -1
         Private ReadOnly Handlers As New Dictionary(Of String, [Delegate])
