@@ -642,15 +642,6 @@ Public Class WebBrowserNet
 
                     MasterTabHtml = NewTab - 1
 
-                    If Not TabInfoList.ContainsKey(NewTab - 1) Then
-                        Dim TabInfo As TabType = New TabType
-                        TabInfo.AddHtmlToBackList(Html)
-                        TabInfoList.Add(MasterTabHtml, TabInfo)
-
-                    Else
-                        TabInfoList(MasterTabHtml).AddHtmlToBackList(Html)
-                    End If
-
                     DocumentText = Html
                 Else
                     SetDocumentHtml(Html, -1)
@@ -938,6 +929,8 @@ Public Class WebBrowserNet
 
     Private Sub Browse()
         Dim BigRetMsg As String = ""
+        RemoveHandler CurrentBrowser.Navigating, AddressOf TheBrowser_Navigating_1
+        RemoveHandler CurrentBrowser.Navigated, AddressOf TheBrowser_Navigated
         AddHandler CurrentBrowser.Navigating, AddressOf TheBrowser_Navigating_1
         AddHandler CurrentBrowser.Navigated, AddressOf TheBrowser_Navigated
         CurrentBrowser.Navigate(_Url)
@@ -1297,6 +1290,7 @@ Public Class WebBrowserNet
             TabInfoList.Add(i, TabInfoList(i + 1))
             TabInfoList.Remove(i + 1)
         Next
+        If MasterTabHtml > Index Then MasterTabHtml -= 1
 
 
         tabControl_webBrowsers.TabPages.Remove(tabControl_webBrowsers.SelectedTab)

@@ -82,6 +82,10 @@ Public Class BrowsingTests
             Assert.True(Host.WaitFor(Function() host.Tabs.TabPages(0).Text = "Current"))
             Assert.Equal({"Current", "New", "Beyond"}, host.Captions())
             Assert.False(host.Control.MultiTab)
+
+            Assert.True(host.Load(Sub() host.Control.SetDocumentHtml(Host.Page("Last"), 1)))
+            Assert.True(host.Load(Sub() host.Click("bt_Back")))
+            Assert.Equal("Current", host.Tabs.TabPages(0).Text)
         End Using
     End Sub
 
@@ -114,6 +118,7 @@ Public Class BrowsingTests
             host.Control.FileSiteConfiance = Host.TrustFile("example.org")
             host.Click("bt_Back")
             Assert.True(Host.WaitFor(Function() host.Events.Contains("Invalid: Domain 127.0.0.1 Not found On Confiance File.")))
+            Assert.Single(host.Events, Function(e) e.StartsWith("Invalid"))
         End Using
     End Sub
 

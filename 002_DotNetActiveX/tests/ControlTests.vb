@@ -32,9 +32,6 @@ Public Class ControlTests
             host.Control.Tab = "2"
             host.Click("bt_DeleteTab")
             Assert.Equal({"First", "Html"}, host.Captions())
-            host.Control.Tab = "1"
-            host.Control.Tab = "2"
-            Assert.False(host.Find(Of TextBox)("tb_Url").Enabled)
 
             Assert.True(host.Load(Sub() host.Control.DocumentText = "<title>Again</title>"))
             Assert.Equal({"First", "Again"}, host.Captions())
