@@ -123,9 +123,11 @@ Public Class WebBrowserNet
     <System.ComponentModel.Description("Donne la version d'IE installé sur le PC")> _
     Public ReadOnly Property BrowserVersion As String
         Get
-            ' A new browser is created on every read just to get the installed version.
-            Dim tmpBrowser = New ExtendedWebBrowser
-            Return tmpBrowser.Version.ToString
+            ' A new browser is created on every read just to get the installed version; it is
+            ' disposed after the read.
+            Using tmpBrowser = New ExtendedWebBrowser
+                Return tmpBrowser.Version.ToString
+            End Using
         End Get
     End Property
 
@@ -446,7 +448,7 @@ Public Class WebBrowserNet
             ieKeyValue = myKey.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
 
             If ieKeyValue Is Nothing Then
-                myKey.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
+                myKey.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).Close()
                 ieKeyValue = myKey.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
 
             End If
@@ -499,6 +501,8 @@ Public Class WebBrowserNet
         Catch ex As Exception
             Throw ex
 
+        Finally
+            If Not ieKeyValue Is Nothing Then ieKeyValue.Close()
         End Try
     End Sub
 
@@ -630,7 +634,7 @@ Public Class WebBrowserNet
                     If CurrentBrowser IsNot Nothing Then
                         Dim tmpTabPage As System.Windows.Forms.TabPage
 
-                        tmpTabPage = CurrentBrowser.Parent
+                        tmpTabPage = TryCast(CurrentBrowser.Parent, System.Windows.Forms.TabPage)
 
                         ' If the target tab holds the current browser, that browser is dropped so
                         ' later address loads do not reuse an HTML tab.
@@ -811,7 +815,7 @@ Public Class WebBrowserNet
             Return True
         Catch ex As Exception
             BigRetMsg = String.Format("Err Retaille : {0}", ex.Message)
-            Return True
+            Return False
         End Try
 
     End Function
@@ -893,8 +897,9 @@ Public Class WebBrowserNet
         isRefresh = True
 
         If TabInfoList.ContainsKey(tabControl_webBrowsers.SelectedIndex) Then
-            ' HTML tabs have no address to reload.
+            ' HTML tabs have no address to reload, so the mark is cleared again.
             If TabInfoList(tabControl_webBrowsers.SelectedIndex).IsHTML Then
+                isRefresh = False
                 Exit Sub
             End If
         End If
@@ -1417,6 +1422,7 @@ Public Class WebBrowserNet
 
     Public Sub TestShowErrorScript(index As Integer)
         Dim TheBrowser As ExtendedWebBrowser = Nothing
+        If index < 1 Then index = 1
         If index <= tabControl_webBrowsers.TabCount Then
 
             If GetBrowserInTab(tabControl_webBrowsers.TabPages(index - 1), TheBrowser) Then

@@ -110,6 +110,8 @@ Public Class BrowsingTests
             Assert.False(host.Load(Sub() host.Type(Host.Root & "Typed"), 2))
             Assert.Equal({"example.org"}, IO.File.ReadAllLines(list))
 
+            Assert.True(host.Load(Sub() host.Control.DocumentText = Host.Page("Html")))
+            host.Click("bt_Refresh")
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "First"))
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Second"))
             Assert.True(host.Control.AddSiteConfiance("http://" & Host.Root, ""))

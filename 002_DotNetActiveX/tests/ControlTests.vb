@@ -75,6 +75,8 @@ Public Class ControlTests
             Assert.Equal("Single", host.Control.Text)
             Assert.True(host.Load(Sub() host.Control.Url = Host.Root & "Second"))
             Assert.Equal("Second", host.Control.Text)
+            Assert.True(host.Load(Sub() host.Control.SetDocumentHtml(Host.Page("Html"), 1)))
+            Assert.Equal("Html", host.Control.Text)
             Assert.Equal("New Tab", host.Tabs.TabPages(0).Text)
 
             host.Control.ShowStyle = 1
