@@ -26,7 +26,7 @@ Public Class TabType
             _TabTitle = value
         End Set
     End Property
-    Private _CurrentBackId As String
+    Private _CurrentBackId As Integer
     Public Property CurrentBackId() As Integer
         Get
             Return _CurrentBackId
