@@ -57,17 +57,15 @@ Public Class SiteConfiance
             ' meth may rewrite url in place before it is parsed. A null meth or an unparseable
             ' result ends in the outer Catch and returns False.
             meth.Invoke(url)
-            Dim ret As New System.Uri(url)
+            Dim siteUri As New System.Uri(url)
             If Not String.IsNullOrEmpty(url) Then
-                Dim MyList As New List(Of String)
-                MyList.Add(url)
                 If IsFileNameFound() = True Then
                     Try
                         Dim actualList As List(Of String) = File.ReadAllLines(_FileName).ToList
-                        If actualList.Contains(ret.Host) Then
+                        If actualList.Contains(siteUri.Host) Then
                             Return True
                         Else
-                            BigRetMsg = String.Format("Domain {0} Not found On Confiance File.", ret.Host)
+                            BigRetMsg = String.Format("Domain {0} Not found On Confiance File.", siteUri.Host)
                             Return False
                         End If
                     Catch ex As Exception
@@ -96,13 +94,13 @@ Public Class SiteConfiance
         If Not String.IsNullOrEmpty(url) Then
             Try
                 meth.Invoke(url)
-                Dim ret As New System.Uri(url)
+                Dim siteUri As New System.Uri(url)
                 Dim MyList As New List(Of String)
-                MyList.Add(ret.Host)
+                MyList.Add(siteUri.Host)
                 If IsFileNameFound() = True Then
                     Try
                         Dim actualList As List(Of String) = File.ReadAllLines(_FileName).ToList
-                        If Not actualList.Contains(ret.Host) Then
+                        If Not actualList.Contains(siteUri.Host) Then
                             File.AppendAllLines(_FileName, MyList)
                         End If
                         Return True
