@@ -118,7 +118,7 @@ Public Class WebBrowserNet
 
 
     Private TheSingleBrowser As ExtendedWebBrowser
-    Private DifHeigthWithSingle As Integer
+    Private DifHeightWithSingle As Integer
     Private _BrowserVersion As String
     <System.ComponentModel.Description("Donne la version d'IE installé sur le PC")> _
     Public ReadOnly Property BrowserVersion As String
@@ -235,12 +235,12 @@ Public Class WebBrowserNet
                     Panel1.Visible = False
                 Case 2 'AddUrl
                     ' Style 1 moves the tab control up to the single browser's Top. Only in that
-                    ' case is it shifted down again by DifHeigthWithSingle and shortened by the
+                    ' case is it shifted down again by DifHeightWithSingle and shortened by the
                     ' same amount.
                     If tabControl_webBrowsers.Top = TheSingleBrowser.Top Then 'First Pass End ReDraw
                         tabControl_webBrowsers.Anchor = Nothing
-                        tabControl_webBrowsers.Top = TheSingleBrowser.Top + DifHeigthWithSingle
-                        tabControl_webBrowsers.Size = New System.Drawing.Size(tabControl_webBrowsers.Size.Width, TheSingleBrowser.Size.Height - DifHeigthWithSingle)
+                        tabControl_webBrowsers.Top = TheSingleBrowser.Top + DifHeightWithSingle
+                        tabControl_webBrowsers.Size = New System.Drawing.Size(tabControl_webBrowsers.Size.Width, TheSingleBrowser.Size.Height - DifHeightWithSingle)
                         tabControl_webBrowsers.Anchor = AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Top Or AnchorStyles.Bottom
                     End If
 
@@ -378,21 +378,21 @@ Public Class WebBrowserNet
         InitializeComponent()
         ' Script errors start shown; each browser gets ScriptErrorsSuppressed as the inverse.
         _ShowErrorScript = True
-        Dim tmpBrowser As ExtendedWebBrowser = New ExtendedWebBrowser()
-        tmpBrowser.ScriptErrorsSuppressed = Not _ShowErrorScript
+        Dim firstTabBrowser As ExtendedWebBrowser = New ExtendedWebBrowser()
+        firstTabBrowser.ScriptErrorsSuppressed = Not _ShowErrorScript
 
         ' The designer tab gets the first browser, and its info takes key 0 to keep TabInfoList in
         ' step.
         tabControl_webBrowsers.SelectTab(0)
-        tmpBrowser.Parent = tabControl_webBrowsers.SelectedTab
-        tmpBrowser.Dock = DockStyle.Fill
+        firstTabBrowser.Parent = tabControl_webBrowsers.SelectedTab
+        firstTabBrowser.Dock = DockStyle.Fill
         MultiTabBackColor = bt_chxNewTab.BackColor
 
         Dim TabInfo As TabType = New TabType
         TabInfo.AddUrlToBackList()
         TabInfoList.Add(0, TabInfo)
 
-        AddHandler tmpBrowser.DocumentCompleted, AddressOf TheBrowser_DocumentCompleted
+        AddHandler firstTabBrowser.DocumentCompleted, AddressOf TheBrowser_DocumentCompleted
 
 
         TheSingleBrowser = New ExtendedWebBrowser
@@ -415,7 +415,7 @@ Public Class WebBrowserNet
 
         ' Must follow the Top assignment above: 46 - 4 = 42 with the designer layout. ShowStyle 2
         ' uses it to push the tab control back under the URL bar.
-        DifHeigthWithSingle = tabControl_webBrowsers.Top - TheSingleBrowser.Top
+        DifHeightWithSingle = tabControl_webBrowsers.Top - TheSingleBrowser.Top
 
     End Sub
 
@@ -463,11 +463,11 @@ Public Class WebBrowserNet
                     If Not ValIE Is Nothing Then ' première récupération
 
                         '10001
-                        Dim valInt As Integer = ValIE.ToString.Length
+                        Dim valueLength As Integer = ValIE.ToString.Length
                         ' Keeps the leading major digits of the stored value: 11001 has 5
                         ' characters and gives "11", 8000 has 4 and gives "8".
-                        If valInt = 5 Then defaultValue = (ValIE.ToString.Substring(0, 2))
-                        If valInt = 4 Then defaultValue = (ValIE.ToString.Substring(0, 1))
+                        If valueLength = 5 Then defaultValue = (ValIE.ToString.Substring(0, 2))
+                        If valueLength = 4 Then defaultValue = (ValIE.ToString.Substring(0, 1))
 
                         If vIE <> defaultValue Then
                             ' Writes the level of the installed browser only when its major
@@ -607,7 +607,7 @@ Public Class WebBrowserNet
     End Property
 
 
-    ' <summary>
+    ''' <summary>
     ''' Action Dans le même onglet ou dans un nouvel onglet.
     ''' </summary>
     ''' <param name="Html">Html To Show</param>
@@ -616,7 +616,7 @@ Public Class WebBrowserNet
     Public Function SetDocumentHtml(ByVal Html As String, Optional NewTab As Integer = 0) As Integer
         ' The caller's multi-tab setting is saved here and restored before returning, because each
         ' case changes it.
-        Dim tmpTab As Boolean = _JavaNewTab
+        Dim savedJavaNewTab As Boolean = _JavaNewTab
 
         ' NewTab: -1 forces a new tab, 0 uses the current logic, n targets the 1-based tab n. An n
         ' beyond the tab count falls back to -1 through recursion.
@@ -653,21 +653,21 @@ Public Class WebBrowserNet
 
         End Select
 
-        _JavaNewTab = tmpTab
+        _JavaNewTab = savedJavaNewTab
 
         ' Returns the 1-based position of the tab selected afterwards.
         Return tabControl_webBrowsers.SelectedIndex + 1
 
     End Function
 
-    ' <summary>
+    ''' <summary>
     ''' Action Dans le même onglet ou dans un nouvel onglet.
     ''' </summary>
     ''' <param name="url">Url To Show</param>
     ''' <param name="NewTab">-1 => Last, 0 => Current Tab, 1 to MaxNumbericOfTab => font to MaxNumbericOfTab, >MaxNumbericOfTab Last-1, </param>
     ''' <remarks></remarks>
     Public Function SetUrl(ByVal url As String, Optional NewTab As Integer = 0) As Integer
-        Dim tmpTab As Boolean = _JavaNewTab
+        Dim savedJavaNewTab As Boolean = _JavaNewTab
 
         Select Case NewTab
             Case -1
@@ -702,7 +702,7 @@ Public Class WebBrowserNet
 
         End Select
 
-        _JavaNewTab = tmpTab
+        _JavaNewTab = savedJavaNewTab
 
         Return tabControl_webBrowsers.SelectedIndex + 1
 
@@ -933,7 +933,6 @@ Public Class WebBrowserNet
     End Sub
 
     Private Sub Browse()
-        Dim BigRetMsg As String = ""
         RemoveHandler CurrentBrowser.Navigating, AddressOf TheBrowser_Navigating_1
         RemoveHandler CurrentBrowser.Navigated, AddressOf TheBrowser_Navigated
         AddHandler CurrentBrowser.Navigating, AddressOf TheBrowser_Navigating_1
@@ -980,15 +979,15 @@ Public Class WebBrowserNet
 
         Dim TheBrowser As ExtendedWebBrowser = sender
         Dim TheDoc As HtmlDocument = TheBrowser.Document
-        Dim SetTile As String = "Unknown Title"
+        Dim PageTitle As String = "Unknown Title"
         Me.Cursor = Cursors.Default
 
         If Not String.IsNullOrEmpty(TheDoc.Title) Then
-            SetTile = TheDoc.Title
+            PageTitle = TheDoc.Title
             ' Titles of 25 characters or more are cut to 21 plus "...": a 30-character title
             ' becomes 24 characters.
-            If SetTile.Length >= 25 Then
-                SetTile = SetTile.Substring(0, 21) & "..."
+            If PageTitle.Length >= 25 Then
+                PageTitle = PageTitle.Substring(0, 21) & "..."
             End If
 
         End If
@@ -998,11 +997,11 @@ Public Class WebBrowserNet
         ' by the selected tab, not by the tab of the sender.
         If TabInfoList.ContainsKey(tabControl_webBrowsers.SelectedIndex) Then
             If Not String.IsNullOrEmpty(TabInfoList(tabControl_webBrowsers.SelectedIndex).TabTitle) Then
-                SetTile = TabInfoList(tabControl_webBrowsers.SelectedIndex).TabTitle
+                PageTitle = TabInfoList(tabControl_webBrowsers.SelectedIndex).TabTitle
             End If
         End If
 
-        TheBrowser.Parent.Text = SetTile
+        TheBrowser.Parent.Text = PageTitle
 
         RaiseEvent PageLoaded()
 
@@ -1154,12 +1153,11 @@ Public Class WebBrowserNet
 
     Private Sub tb_Url_Enter(sender As Object, e As System.EventArgs) Handles tb_Url.Enter
         Try
-            Dim aa As New Object
-            aa = Me.Parent
+            Dim oldParent As Control = Me.Parent
 
             Me.ParentForm.Validate(False)
 
-            Me.Parent = aa
+            Me.Parent = oldParent
         Catch ex As Exception
 
         End Try
@@ -1264,13 +1262,13 @@ Public Class WebBrowserNet
         ' setter.
         If tabControl_webBrowsers.TabPages.Count <= 1 Then Exit Sub
 
-        Dim ExtendedIndex As Integer = -1
+        Dim CurrentBrowserIndex As Integer = -1
         ' On récupéres l'index du browser courant.
         If Not CurrentBrowser Is Nothing Then
             Dim TheParent As TabPage = CurrentBrowser.Parent
             For i As Integer = 0 To tabControl_webBrowsers.TabPages.Count - 1
                 If tabControl_webBrowsers.TabPages(i).Equals(TheParent) Then
-                    ExtendedIndex = i
+                    CurrentBrowserIndex = i
                     Exit For
                 End If
             Next
@@ -1310,7 +1308,7 @@ Public Class WebBrowserNet
         If Not CurrentBrowser Is Nothing Then
             ' Runs only when the deleted tab held the current browser. The search goes downward
             ' from the old position to tab 1 for an address tab, and tab 0 is not examined.
-            If Index = ExtendedIndex Then
+            If Index = CurrentBrowserIndex Then
 
 
                 For y As Integer = Min(Index, tabControl_webBrowsers.TabPages.Count - 1) To 1 Step -1
@@ -1410,11 +1408,11 @@ Public Class WebBrowserNet
             formParam.ShowDialog()
 
             SetDebugState(formParam.chk_ShowError.Checked)
-            Dim a As Integer = _MaxTab
+            Dim previousMaxTab As Integer = _MaxTab
 
             ' TryParse sets the target to 0 on failure, so the previous maximum is restored.
             If Integer.TryParse(formParam.tb_MaxTab.Text, _MaxTab) = False Then
-                _MaxTab = a
+                _MaxTab = previousMaxTab
             End If
 
         End Using
