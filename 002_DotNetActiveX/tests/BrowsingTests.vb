@@ -1,6 +1,6 @@
 ''' <summary>
-''' B1 to B5 and B10: opening addresses, showing HTML, the tab-targeting calls, Back and Forward,
-''' and the trust list.
+''' Opening addresses, showing HTML, the tab-targeting calls, Back and Forward, and the trust
+''' list.
 ''' </summary>
 Public Class BrowsingTests
     <Fact>

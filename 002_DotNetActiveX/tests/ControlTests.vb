@@ -1,8 +1,8 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' B6 to B9 and B11 to B17: tabs, display styles, multi-tab, the parameters dialog, emulation,
-''' script errors, printing, size, parent window, focus and COM registration.
+''' Tabs, display styles, multi-tab, the parameters dialog, emulation, script errors, printing,
+''' size, parent window, focus and COM registration.
 ''' </summary>
 Public Class ControlTests
     <Fact>
